@@ -243,6 +243,7 @@ Partial Friend Class Form1
         cbModel.Enabled = True
         cbCom.Enabled = True
         OpLoCo.Enabled = False
+        OpHiCo.Enabled = False
         cbTrack.Enabled = False
         cmdWrite.Enabled = False
         cmdAbort.Enabled = False
@@ -264,6 +265,7 @@ Partial Friend Class Form1
                 MsgBox("Errore leggendo elenco modelli supportati")
                 Exit Sub
             End If
+            x = Mid(x, 1, slen - 1)
             ' The list is comma separated, and the text after the last comma becomes the final
             ' item. "A,B,C" gives A, B, C.
             y = InStr(x, ",")
