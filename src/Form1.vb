@@ -83,27 +83,27 @@ Partial Friend Class Form1
         Dim appo As Short
         Dim z As String
         z = cbTrack.Text
-        If z = CType(1, String) Then
+        If z = "1" Then
             Text1.Text = card
-        ElseIf z = CType(2, String) Then
+        ElseIf z = "2" Then
             Text2.Text = card
-        ElseIf z = CType(3, String) Then
+        ElseIf z = "3" Then
             Text3.Text = card
-        ElseIf z = CType(4, String) Then
+        ElseIf z = "4" Then
             ' For values 4 to 7 the card string must contain vbCr. Otherwise appo is 0 and Mid
             ' gets a length of -1.
             appo = InStr(card, vbCr)
             Text1.Text = Mid(card, 1, appo - 1)
             Text2.Text = Mid(card, appo + 1)
-        ElseIf z = CType(5, String) Then
+        ElseIf z = "5" Then
             appo = InStr(card, vbCr)
             Text2.Text = Mid(card, 1, appo - 1)
             Text3.Text = Mid(card, appo + 1)
-        ElseIf z = CType(6, String) Then
+        ElseIf z = "6" Then
             appo = InStr(card, vbCr)
             Text1.Text = Mid(card, 1, appo - 1)
             Text3.Text = Mid(card, appo + 1)
-        ElseIf z = CType(7, String) Then
+        ElseIf z = "7" Then
             appo = InStr(card, vbCr)
             Text1.Text = Mid(card, 1, appo - 1)
             card = Mid(card, appo + 1)
@@ -349,19 +349,19 @@ Partial Friend Class Form1
         x = ""
         z = cbTrack.Text
         ' Track 0 matches no branch, so an empty string is written.
-        If z = CType(1, String) Then
+        If z = "1" Then
             x = Text1.Text
-        ElseIf z = CType(2, String) Then
+        ElseIf z = "2" Then
             x = Text2.Text
-        ElseIf z = CType(3, String) Then
+        ElseIf z = "3" Then
             x = Text3.Text
-        ElseIf z = CType(4, String) Then
+        ElseIf z = "4" Then
             x = Text1.Text & vbCr & Text2.Text
-        ElseIf z = CType(5, String) Then
+        ElseIf z = "5" Then
             x = Text2.Text & vbCr & Text3.Text
-        ElseIf z = CType(6, String) Then
+        ElseIf z = "6" Then
             x = Text1.Text & vbCr & Text3.Text
-        ElseIf z = CType(7, String) Then
+        ElseIf z = "7" Then
             x = Text1.Text & vbCr & Text2.Text & vbCr & Text3.Text
         End If
         ' Success only starts the write. Buttons are restored by cmdAbort_Click or by callback
