@@ -61,11 +61,7 @@ Partial Friend Class Form1
         ' MsgCode is handed to NBStart, so reader events come back as this window message. These
         ' messages go only to CallBackBadge and never reach the base handler.
         If m.Msg = MsgCode Then
-            Dim wparam, lparam As Integer
-            wparam = m.WParam.ToInt32
-            lparam = m.LParam.ToInt32
-
-            CallBackBadge(HReader, wparam, lparam, 0)
+            CallBackBadge(HReader, m.WParam.ToInt32, m.LParam.ToInt32, 0)
         Else
             MyBase.WndProc(m)
         End If
