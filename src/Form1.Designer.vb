@@ -5,7 +5,7 @@ Partial Class Form1
 	Protected Overloads Overrides Sub Dispose(ByVal Disposing As Boolean)
 		If Disposing Then
 			If Not isTerminated = True Then
-				Form_Terminate_Renamed()
+				Form_Terminate()
 				isTerminated = True
 			End If
 			If Not components Is Nothing Then

@@ -378,7 +378,7 @@ Partial Friend Class Form1
         LoadPorts()
         If NBInitialize() < 0 Then MsgBox("Errore in inizializzazione API")
     End Sub
-    Private Sub Form_Terminate_Renamed()
+    Private Sub Form_Terminate()
         NBUninitialize()
     End Sub
 
